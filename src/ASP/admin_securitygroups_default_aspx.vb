@@ -11,6 +11,7 @@ Namespace ASP
 
     Public Class admin_securitygroups_default_aspx
         Inherits Global.admin_securitygroups_default
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
