@@ -34,6 +34,14 @@ Partial Class admin_securitygroups_default
             Response.Redirect("/admin/accessdenied")
         End If
 
+        If Not IsPostBack Then
+            Dim layout As DataTable = SqlDataLayer.GetDataTable("SELECT PageSize, SortExpression FROM GridLayouts WHERE UserID = @UserID AND PageName = @PageName", "@UserID", SqlDataLayer.CurrentUserID, "@PageName", "SecurityGroups")
+            If layout.Rows.Count > 0 Then
+                SetGridPageSize(layout.Rows(0)("PageSize"))
+                RadGrid1.MasterTableView.SortExpressions.AddSortExpression(layout.Rows(0)("SortExpression").ToString())
+            End If
+        End If
+
     End Sub
 
 
@@ -63,6 +71,8 @@ Partial Class admin_securitygroups_default
 
 
     Protected Sub RadGrid1_PreRender(sender As Object, e As System.EventArgs) Handles RadGrid1.PreRender
+
+        RadGrid1.MasterTableView.GetColumn("SecurityGroupID").Visible = (Session("ShowID") = "true")
 
         Dim securityGroupIDLabel As Label = CType(RadGrid1.FindControl("Label1"), Label)
         If securityGroupIDLabel IsNot Nothing AndAlso securityGroupIDLabel.Text = "" Then
@@ -177,6 +187,42 @@ Partial Class admin_securitygroups_default
 
         End If
 
+    End Sub
+
+
+    Protected Sub RadGrid1_ItemCommand(ByVal sender As Object, ByVal e As GridCommandEventArgs) Handles RadGrid1.ItemCommand
+        If e.CommandName = "EditSecurityGroup" Then
+            Dim fields As String() = e.CommandArgument.ToString().Split("¿"c)
+            If fields(0) = "1" Then
+                Response.Redirect("addadsg.aspx?id=" & fields(1))
+            Else
+                Response.Redirect("manage.aspx?id=" & fields(1))
+            End If
+        End If
+    End Sub
+
+
+    Protected Sub GridActionsComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As RadComboBoxSelectedIndexChangedEventArgs) Handles GridActionsComboBox.SelectedIndexChanged
+        SqlDataLayer.ExecuteScalar("DELETE FROM GridLayouts WHERE UserID = @UserID AND PageName = @PageName", "@UserID", SqlDataLayer.CurrentUserID, "@PageName", "SecurityGroups")
+
+        If GridActionsComboBox.SelectedValue = "Save" Then
+            SqlDataLayer.ExecuteScalar("INSERT INTO GridLayouts (UserID, PageName, PageSize, SortExpression) VALUES (@UserID, @PageName, @PageSize, @SortExpression)", "@UserID", SqlDataLayer.CurrentUserID, "@PageName", "SecurityGroups",
+                "@PageSize", If(RadGrid1.AllowPaging, RadGrid1.PageSize, 0), "@SortExpression", RadGrid1.MasterTableView.SortExpressions.GetSortString())
+        Else
+            RadGrid1.MasterTableView.SortExpressions.Clear()
+            SetGridPageSize(GridActionsComboBox.SelectedValue)
+        End If
+
+        RadGrid1.Rebind()
+    End Sub
+
+
+    ' A page size of 0 shows all records on one page.
+    Private Sub SetGridPageSize(ByVal pageSize As Integer)
+        RadGrid1.AllowPaging = pageSize > 0
+        If pageSize > 0 Then
+            RadGrid1.PageSize = pageSize
+        End If
     End Sub
 
 
