@@ -27,7 +27,9 @@ INSERT INTO [SecurityGroups] VALUES
  (9, 'Domain Admins', 'Directory administrators', 1, 1, '2026-12-01 08:00:00', 'S-1-5-21-1-512', 1, 'cn=Domain Admins,ou=Groups,dc=example,dc=local', 0),
  (10, 'Server Operators', 'Windows server team', 1, 1, '2026-12-01 08:00:00', 'S-1-5-21-1-549', 1, 'cn=Server Operators,ou=Groups,dc=example,dc=local', 0),
  (11, 'Sales', 'Sales staff', 1, 1, '2026-12-01 08:00:00', 'S-1-5-21-1-1101', 1, 'cn=Sales,ou=Groups,dc=example,dc=local', 1),
- (12, 'Web Team', 'Intranet editors', 0, NULL, NULL, NULL, NULL, NULL, 0)
+ (12, 'Web Team', 'Intranet editors', 0, NULL, NULL, NULL, NULL, NULL, 0),
+ (13, 'Testers', 'Quality assurance', 0, NULL, NULL, NULL, NULL, NULL, 0),
+ (14, 'Support Partners', 'Vendor support access', 0, NULL, NULL, NULL, NULL, NULL, 1)
 GO
 INSERT INTO [SecurityGroupsMembership] VALUES
  (1, 'EXAMPLE\admin'), (1, 'EXAMPLE\reader'), (2, 'EXAMPLE\reader'), (3, 'EXAMPLE\mjones'),
