@@ -8,11 +8,13 @@ Public Module ADSync
         Dim groupDN As String, domainPath As String, netBIOS As String, account As String, secret As String
         Using conn As New SqlConnection(ApplicationConfig.ConnectionString)
             conn.Open()
-            Using cmd As New SqlCommand("SELECT sg.SecurityGroupName, sg.PAReadID, sg.LDAP, d.LDAPPath, d.NetBIOSName FROM SecurityGroups sg JOIN ADDomains d ON d.ADDomainID = sg.ADDomainID WHERE sg.SecurityGroupID = @SecurityGroupID", conn)
+            Using cmd As New SqlCommand("SELECT sg.SecurityGroupName, sg.PAReadID, sg.LDAP, d.LDAPPath, d.NetBIOSName FROM SecurityGroups sg LEFT JOIN ADDomains d ON d.ADDomainID = sg.ADDomainID WHERE sg.SecurityGroupID = @SecurityGroupID", conn)
                 cmd.Parameters.AddWithValue("@SecurityGroupID", SecurityGroupID)
                 Using r As SqlDataReader = cmd.ExecuteReader()
-                    If Not r.Read() Then Throw New ArgumentException("No AD security group with ID " & SecurityGroupID)
+                    If Not r.Read() Then Throw New ArgumentException("No security group with ID " & SecurityGroupID)
                     SecurityGroupName = r.GetString(0)
+                    ' A local group has no directory counterpart: nothing to synchronise.
+                    If r.IsDBNull(2) Then Return
                     PasswordID = Convert.ToInt32(r(1))
                     groupDN = r.GetString(2)
                     domainPath = r.GetString(3)

@@ -4,7 +4,7 @@ Public Class RuleTests
     <Fact>
     Public Sub DeletingAnADGroupIsAuditedAsSuch()
         Dim page As New PageClient()
-        page.PostBack("RadGrid1", "Page$1")
+        page.PostBack("RadGrid1", "Filter", New Dictionary(Of String, String) From {{"RadGrid1$f$SecurityGroupName", "Server Operators"}})
         PageTests.MenuClick(page, "Server Operators", "Delete")
         Assert.Contains("The ADSecurityGroup with Security Group Name: Server Operators has been removed.", page.Html)
         Assert.Equal(1, Scalar("SELECT COUNT(*) FROM AuditLog WHERE AuditEventType = 'ADSecurityGroupDeleted' AND AuditEventDescription = 'Security Group Name: Server Operators'"))
@@ -18,6 +18,14 @@ Public Class RuleTests
         PageTests.MenuClick(page, "Domain Admins", "Manual Synchronization")
         Assert.Equal(0, Scalar("SELECT COUNT(*) FROM SecurityGroupsMembership WHERE SecurityGroupID = 9"))
         Assert.True(CDate(Scalar("SELECT ADSyncTime FROM SecurityGroups WHERE SecurityGroupID = 9")) > #12/1/2026 8:00:00 AM#)
+    End Sub
+
+    <Fact>
+    Public Sub SynchronizingALocalGroupChangesNothing()
+        Dim page As New PageClient()
+        PageTests.MenuClick(page, "Developers", "Manual Synchronization")
+        Assert.Equal("/admin/securitygroups/securitygroupmembership?id=4", page.Location)
+        Assert.Equal(2, Scalar("SELECT COUNT(*) FROM SecurityGroupsMembership WHERE SecurityGroupID = 4"))
     End Sub
 
     <Fact>
