@@ -3,6 +3,10 @@ Public Module ADSync
 
     Public SecurityGroupName As String
     Public PasswordID As Integer
+    ' Mono closes a DirectoryEntry's LDAP connection (on Dispose or in its finalizer) in a race with the
+    ' connection's reader thread that can crash the host; the entries are kept instead, and the directory
+    ' closes their idle connections.
+    Private ReadOnly Entries As New List(Of DirectoryEntry)
 
     Public Sub SyncADSecurityGroupMembership(SecurityGroupID As Integer, ByRef SecurityGroupName As String, ByRef PasswordID As Integer)
         Dim groups As DataTable = SqlDataLayer.GetDataTable("SELECT sg.SecurityGroupName, sg.PAReadID, sg.LDAP, d.LDAPPath, d.NetBIOSName FROM SecurityGroups sg LEFT JOIN ADDomains d ON d.ADDomainID = sg.ADDomainID WHERE sg.SecurityGroupID = @SecurityGroupID", "@SecurityGroupID", SecurityGroupID)
@@ -22,14 +26,14 @@ Public Module ADSync
         Dim domainPath As String = group("LDAPPath")
         Dim server As String = domainPath.Substring(0, domainPath.IndexOf("/"c, "LDAP://".Length) + 1)
         Dim members As New List(Of String())
-        Using grp As New DirectoryEntry(server & group("LDAP"), account, secret)
-            For Each memberDN As Object In grp.Properties("member")
-                Using u As New DirectoryEntry(server & memberDN.ToString(), account, secret)
-                    members.Add(New String() {netBIOS & "\" & u.Properties("sAMAccountName").Value.ToString(),
-                                              Convert.ToString(u.Properties("givenName").Value), Convert.ToString(u.Properties("sn").Value)})
-                End Using
-            Next
-        End Using
+        Dim grp As New DirectoryEntry(server & group("LDAP"), account, secret)
+        SyncLock Entries : Entries.Add(grp) : End SyncLock
+        For Each memberDN As Object In grp.Properties("member")
+            Dim u As New DirectoryEntry(server & memberDN.ToString(), account, secret)
+            SyncLock Entries : Entries.Add(u) : End SyncLock
+            members.Add(New String() {netBIOS & "\" & u.Properties("sAMAccountName").Value.ToString(),
+                                      Convert.ToString(u.Properties("givenName").Value), Convert.ToString(u.Properties("sn").Value)})
+        Next
 
         For Each m As String() In members
             If SqlDataLayer.ExecuteScalar("SELECT COUNT(*) FROM UserAccounts WHERE UserID = @UserID", "@UserID", m(0)) = 0 Then
