@@ -133,57 +133,65 @@ Partial Class admin_securitygroups_default
         End If
 
         If e.Item.Text = "Manual Synchronization" Then
+            If SqlDataLayer.CheckUserPermission("SecurityGroupsAdministrator") = "False" Then
+                Response.Redirect("/admin/accessdenied")
+            End If
             SyncADSecurityGroupMembership(Convert.ToInt32(fields(1)), SecurityGroupName, PasswordID)
             Response.Redirect("/admin/securitygroups/securitygroupmembership?id=" & fields(1))
         End If
 
         If e.Item.Text = "Delete" Then
+            If SqlDataLayer.CheckUserPermission("SecurityGroupsAdministrator") = "False" Then
+                Response.Redirect("/admin/accessdenied")
+            End If
+
             Dim connectionString As String = ApplicationConfig.ConnectionString
             Dim pageMessage As String
 
 
-            Dim sqlConnection As SqlConnection = New SqlConnection(connectionString)
-            Dim sqlCmd As SqlCommand = New SqlCommand("spSecurityGroups_CountPasswords", sqlConnection)
-            sqlCmd.CommandTimeout = 0
-
-            Dim returnValue As Integer
-
-            sqlCmd.CommandType = CommandType.StoredProcedure
-            sqlCmd.Parameters.Add(New SqlParameter("@SecurityGroupID", fields(1)))
-
-            sqlConnection.Open()
-            returnValue = sqlCmd.ExecuteScalar()
-            sqlConnection.Close()
-
-            If Not (returnValue = 0) Then
-                pageMessage = "This Security Group cannot be deleted - there are passwords assigned to it." + vbNewLine + vbNewLine + "To assign the passwords to a different Security Group, perform a search for all passwords in any of the folders tied to this Security Group."
-                RadAjaxManager1.Alert(pageMessage)
-            Else
-                sqlCmd = New SqlCommand("spSecurityGroups_Delete", sqlConnection)
-                sqlCmd.CommandType = CommandType.StoredProcedure
+            Using sqlConnection As SqlConnection = New SqlConnection(connectionString)
+                Dim sqlCmd As SqlCommand = New SqlCommand("spSecurityGroups_CountPasswords", sqlConnection)
                 sqlCmd.CommandTimeout = 0
+
+                Dim returnValue As Integer
+
+                sqlCmd.CommandType = CommandType.StoredProcedure
                 sqlCmd.Parameters.Add(New SqlParameter("@SecurityGroupID", fields(1)))
-                sqlCmd.Parameters.Add(New SqlParameter("@SecurityGroupName", fields(0)))
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                returnValue = sqlCmd.ExecuteScalar()
                 sqlConnection.Close()
 
-                If fields(2) = "1" Then
-                    AuditLogEventArgs.AuditEventType = "ADSecurityGroupDeleted"
+                If Not (returnValue = 0) Then
+                    pageMessage = "This Security Group cannot be deleted - there are passwords assigned to it." + vbNewLine + vbNewLine + "To assign the passwords to a different Security Group, perform a search for all passwords in any of the folders tied to this Security Group."
+                    RadAjaxManager1.Alert(pageMessage)
                 Else
-                    AuditLogEventArgs.AuditEventType = "LocalSecurityGroupDeleted"
+                    sqlCmd = New SqlCommand("spSecurityGroups_Delete", sqlConnection)
+                    sqlCmd.CommandType = CommandType.StoredProcedure
+                    sqlCmd.CommandTimeout = 0
+                    sqlCmd.Parameters.Add(New SqlParameter("@SecurityGroupID", fields(1)))
+                    sqlCmd.Parameters.Add(New SqlParameter("@SecurityGroupName", fields(0)))
+
+                    sqlConnection.Open()
+                    sqlCmd.ExecuteNonQuery()
+                    sqlConnection.Close()
+
+                    If fields(2) = "1" Then
+                        AuditLogEventArgs.AuditEventType = "ADSecurityGroupDeleted"
+                    Else
+                        AuditLogEventArgs.AuditEventType = "LocalSecurityGroupDeleted"
+                    End If
+
+                    AuditLogEventArgs.AuditEventDescription = "Security Group Name: " & fields(0)
+                    AuditLogEventArgs.AuditLogEvent(Nothing, e)
+
+                    RadGrid1.Rebind()
+
+
+                    pageMessage = "The " & Replace(AuditLogEventArgs.AuditEventType, "Deleted", "") + " with Security Group Name: " & fields(0) & " has been removed."
+                    RadAjaxManager1.Alert(pageMessage)
                 End If
-
-                AuditLogEventArgs.AuditEventDescription = "Security Group Name: " & fields(0)
-                AuditLogEventArgs.AuditLogEvent(Nothing, e)
-
-                RadGrid1.Rebind()
-
-
-                pageMessage = "The " & Replace(AuditLogEventArgs.AuditEventType, "Deleted", "") + " with Security Group Name: " & fields(0) & " has been removed."
-                RadAjaxManager1.Alert(pageMessage)
-            End If
+            End Using
 
         End If
 

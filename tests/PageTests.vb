@@ -120,6 +120,17 @@ Public Class PageTests
     End Sub
 
     <Fact>
+    Public Sub SynchronizationAndDeleteAreRefusedToAUserWithoutAdministratorPermission()
+        Dim page As New PageClient("EXAMPLE\reader")
+        MenuClick(page, "Sales", "Manual Synchronization")
+        Assert.Equal("/admin/accessdenied", page.Location)
+        page.Open()
+        MenuClick(page, "Managers", "Delete")
+        Assert.Equal("/admin/accessdenied", page.Location)
+        Assert.Contains("Managers", Rows(New PageClient().Html))
+    End Sub
+
+    <Fact>
     Public Sub ToggleShowsAndHidesTheIDColumn()
         Dim page As New PageClient()
         Assert.DoesNotContain(">SecurityGroupID<", page.Html)
