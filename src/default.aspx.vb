@@ -94,21 +94,21 @@ Partial Class admin_securitygroups_default
                     menu.EnableViewState = False
                     menu.Items.Clear()
 
-                    Dim item1 As New RadMenuItem
-                    item1.ApplyStyleSheetSkin(Page)
-                    item1.FocusedCssClass = "BaseColor"
-                    item1.Text = "Manage Members"
-                    item1.ImageUrl = "~/images/black-user-accounts-16.png"
-                    item1.Attributes.Add("style", "cursor: pointer;")
-                    menu.Items.Add(item1)
+                    Dim itemManageMembers As New RadMenuItem
+                    itemManageMembers.ApplyStyleSheetSkin(Page)
+                    itemManageMembers.FocusedCssClass = "BaseColor"
+                    itemManageMembers.Text = "Manage Members"
+                    itemManageMembers.ImageUrl = "~/images/black-user-accounts-16.png"
+                    itemManageMembers.Attributes.Add("style", "cursor: pointer;")
+                    menu.Items.Add(itemManageMembers)
 
-                    Dim item2 As New RadMenuItem
-                    item2.ApplyStyleSheetSkin(Page)
-                    item2.FocusedCssClass = "BaseColor"
-                    item2.Text = "Manual Synchronization"
-                    item2.ImageUrl = "~/images/black-sync-16.png"
-                    item2.Attributes.Add("style", "cursor: pointer;")
-                    menu.Items.Add(item2)
+                    Dim itemManualSynchronization As New RadMenuItem
+                    itemManualSynchronization.ApplyStyleSheetSkin(Page)
+                    itemManualSynchronization.FocusedCssClass = "BaseColor"
+                    itemManualSynchronization.Text = "Manual Synchronization"
+                    itemManualSynchronization.ImageUrl = "~/images/black-sync-16.png"
+                    itemManualSynchronization.Attributes.Add("style", "cursor: pointer;")
+                    menu.Items.Add(itemManualSynchronization)
 
                     Dim itemDelete As New RadMenuItem
                     itemDelete.ApplyStyleSheetSkin(Page)
